@@ -1,0 +1,122 @@
+Imports System.IO
+Imports System.Security.Cryptography
+Imports System.Text
+
+Module modini
+    Private Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
+    Private Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
+    Dim TripleDes As New TripleDESCryptoServiceProvider
+    Private key As String = ";iubq#$wfep94tp9t8%tp89tn2cr%7ectw7;atwenf9  n6;AWBIZUSGU GBVKJFVCPN4198Q3R ;UZVHF;NGQO8B3$YB;OVA VOIGACUG ZJH, "
+    Private ServiceProviderLoaded As Boolean = False 'Flag set when provider loaded
+
+    Friend Function EncryptData(ByVal plaintext As String) As String
+
+        'Convert strings into byte arrays.
+        Dim plaintextbytes As Byte() = Encoding.Unicode.GetBytes(plaintext)
+        'Encrypt using 3DES.
+        Dim EncryptedStream As New MemoryStream
+        Dim CryptStream As New CryptoStream(EncryptedStream, _
+                        TripleDes.CreateEncryptor, _
+                        System.Security.Cryptography.CryptoStreamMode.Write)
+        CryptStream.Write(plaintextbytes, 0, plaintextbytes.Length)
+        CryptStream.FlushFinalBlock()
+
+        'Convert back to a string.
+        Return Convert.ToBase64String(EncryptedStream.ToArray)
+    End Function
+
+    Friend Function DecryptData(ByVal encryptedtext As String) As String
+
+        'Convert from Base64 to binary
+        Dim encryptedBytes As Byte() = Convert.FromBase64String(encryptedtext)
+        'Decrypt
+        Dim DecryptedStream As New System.IO.MemoryStream
+        Dim CryptStream As New CryptoStream(DecryptedStream, _
+                            TripleDes.CreateDecryptor, _
+                            CryptoStreamMode.Write)
+        CryptStream.Write(encryptedBytes, 0, encryptedBytes.Length)
+        CryptStream.FlushFinalBlock()
+
+        'Return to string, this had better still be your original string!
+        Return Encoding.Unicode.GetString(DecryptedStream.ToArray)
+    End Function
+
+    Private Function TruncateHash(ByVal key As String, ByVal length As Integer) As Byte()
+        Dim sha1 As New SHA1CryptoServiceProvider
+
+        Dim KeyBytes() As Byte = Encoding.Unicode.GetBytes(key)
+
+
+        Dim hash() As Byte = sha1.ComputeHash(KeyBytes)
+
+        'Truncate or pad the hash. 
+        ReDim Preserve hash(length - 1)
+        Return hash
+    End Function
+
+    Friend Sub SetServiceProvider()
+        On Error Resume Next
+        TripleDes.Key = TruncateHash(key, TripleDes.KeySize \ 8)
+        TripleDes.IV = TruncateHash("o6h%#%", TripleDes.BlockSize \ 8)
+        ServiceProviderLoaded = True
+    End Sub
+
+    Friend Function ReadIni(ByVal ComputerKey As String, ByVal ProductCode As String, ByVal Section As String, ByVal Key As String) As String
+        If Not ServiceProviderLoaded Then SetServiceProvider()
+
+        Dim INIFile As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\ValneRio" & "\" & ProductCode & ".INI"
+        If INIFile.Length > 0 Then
+            Dim temp As String
+            temp = Space(255)
+            Dim size As Integer = GetPrivateProfileString(Section, Key, "", temp, 255, INIFile)
+            If Not size = 0 Then ReadIni = Microsoft.VisualBasic.Left(temp, size)
+
+            If (ReadIni IsNot Nothing) Then
+                ReadIni = DecryptData(ReadIni)
+                If ReadIni.StartsWith(ComputerKey & "|" & ProductCode & "|") = False Then
+                    'Entry (Not ComputerKey)
+                    ReadIni = Nothing
+                    Exit Function
+                End If
+                'Remove Key
+                ReadIni = ReadIni.Remove(0, ComputerKey.Length + 1 + ProductCode.Length + 1)
+                ReadIni = ReadIni
+
+                'Entry
+            Else
+                'No Entry
+            End If
+        Else
+            'No Entry
+            ReadIni = Nothing
+        End If
+    End Function
+
+    Friend Sub WriteIni(ByVal ComputerKey As String, ByVal ProductCode As String, ByVal Section As String, ByVal Key As String, ByVal Value As String)
+        If Not ServiceProviderLoaded Then SetServiceProvider()
+
+        Dim INIFile As String = (Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\ValneRio" & "\" & ProductCode & ".INI")
+
+        If Value IsNot Nothing Then
+            Value = EncryptData(ComputerKey & "|" & ProductCode & "|" & Value)
+        End If
+
+        If INIFile.Length > 0 Then
+            On Error GoTo Err_generator
+            WritePrivateProfileString(Section, Key, Value, INIFile)
+            Exit Sub
+Err_generator:
+            On Error GoTo 0
+            If INIFile.Length > 0 Then
+                WritePrivateProfileString(Section, Key, Value, INIFile)
+            Else
+                Err.Raise(Err.Description)
+            End If
+        End If
+    End Sub
+
+    Friend Function GetFormatedDateString(ByVal input As Date) As String
+        Return input.ToString("ddMMyyyy", System.Globalization.CultureInfo.InvariantCulture)
+    End Function
+
+End Module
