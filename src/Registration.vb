@@ -32,7 +32,6 @@ Public Class Registration
     Private Const POS_17_MULTIPLIER As Integer = 1
     Private Const MOD_NUMBER As Int32 = 211
 
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
 
     Private Function PartOK(ByVal sPart As String) As Boolean
         sPart = Trim$(sPart)

@@ -3,8 +3,6 @@ Imports System.Security.Cryptography
 Imports System.Text
 
 Module modIniSettings
-    Private Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
-    Private Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
 
     Private TripleDes As New TripleDESCryptoServiceProvider
     Private key As String = "qwefo23988hdww##ef"
@@ -62,7 +60,7 @@ Module modIniSettings
         ServiceProviderLoaded = True
     End Sub
 
-    Friend Function IniSettingsReadIni(ByVal Section As String, ByVal Key As String, ByVal Entrypted As Boolean) As String
+    Friend Function IniSettingsReadIni(ByVal Section As String, ByVal Key As String, Optional ByVal Entrypted As Boolean = False) As String
         If Not ServiceProviderLoaded Then SetServiceProvider()
 
         Dim INIFile As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\ValneRio" & "\settings.INI"

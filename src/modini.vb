@@ -3,8 +3,6 @@ Imports System.Security.Cryptography
 Imports System.Text
 
 Module modini
-    Private Declare Function GetPrivateProfileString Lib "kernel32" Alias "GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As String, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
-    Private Declare Function WritePrivateProfileString Lib "kernel32" Alias "WritePrivateProfileStringA" (ByVal lpApplicationName As String, ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Integer
     Dim TripleDes As New TripleDESCryptoServiceProvider
     Private key As String = ";iubq#$wfep94tp9t8%tp89tn2cr%7ectw7;atwenf9  n6;AWBIZUSGU GBVKJFVCPN4198Q3R ;UZVHF;NGQO8B3$YB;OVA VOIGACUG ZJH, "
     Private ServiceProviderLoaded As Boolean = False 'Flag set when provider loaded

@@ -88,7 +88,7 @@ Public Class LicenseHelper
                 Throw New Exception(errResponse.error & " Error Code: " & errResponse.code)
             Else
                 If result IsNot Nothing Then
-                    Dim response As StatuResponse = JsonConvert.DeserializeObject(Of StatuResponse)(result)
+                    Dim response As ActionResponseServerLicense = JsonConvert.DeserializeObject(Of ActionResponseServerLicense)(result)
                     ' Only the exact value "active" returns True. Any other status returns False.
                     If response.status_check = "active" Then
                         Return True
@@ -289,7 +289,7 @@ Public Class LicenseHelper
                 ' ReSharper disable once NotResolvedInText
                 Throw New Exception(errResponse.error & " Error Code: " & errResponse.code)
             ElseIf result IsNot Nothing Then
-                Dim response As ActionResponse = JsonConvert.DeserializeObject(Of ActionResponse)(result)
+                Dim response As ActionResponseServerLicense = JsonConvert.DeserializeObject(Of ActionResponseServerLicense)(result)
                 ' Only an explicit deactivated=true returns True. A missing field deserializes to
                 ' False.
                 If response.deactivated Then
@@ -365,7 +365,7 @@ Public Class LicenseHelper
 
             ElseIf result IsNot Nothing Then
 
-                Dim response As ActionResponse = JsonConvert.DeserializeObject(Of ActionResponse)(result)
+                Dim response As ActionResponseServerLicense = JsonConvert.DeserializeObject(Of ActionResponseServerLicense)(result)
                 ' The server's message field is reported under the label "Remaining".
                 result = "Activated: " & response.activated & " Remaining: " & response.message
                 ' Only activated=true counts as success. Every other outcome throws.
