@@ -1,5 +1,5 @@
 ' What a calling add-in does: create the Application, enable the licensing, pick the product and
-' read the licence state.
+' read the licence state, then show the about box.
 Module Program
     Sub Main()
         Dim App As New ValneRio.Library.Application("ValneRio", "DataPoint", "3.0.0.0")
@@ -12,6 +12,7 @@ Module Program
             Console.WriteLine("IsDemo:      " & .IsDemo())
             Console.WriteLine("DemoEndDate: " & .DemoEndDate().ToString("yyyy-MM-dd HH:mm"))
             Console.WriteLine("ComputerKey: " & .ComputerKey)
+            .ShowAbout(0, 0, 0, 0, "EN", False)
         End With
     End Sub
 End Module

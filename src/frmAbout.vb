@@ -263,6 +263,8 @@ Partial Public Class frmAbout
 		' If this check fails, no wizard is shown and the license state is not read again.
 		If fUnlockWizard.TestAdminOk() Then
 			Call fUnlockWizard.ShowDialog()
+			' The wizard ends hidden, not closed, and Mono gives its owner back only on Close.
+			Me.Enabled = True
 			
 			With ProductInfo
 				' This runs once the wizard has closed, whatever its result, so the text built
@@ -282,6 +284,8 @@ Partial Public Class frmAbout
         fActivationWizard.Refresh()
 		If fActivationWizard.TestAdminOk() Then
 			Call fActivationWizard.ShowDialog()
+			' The wizard ends hidden, not closed, and Mono gives its owner back only on Close.
+			Me.Enabled = True
 			
 			With ProductInfo
 				Call .LicenseInfo.Initialize(.mLanguage, .mProductCode, .mRegistryAppName, .mRegistrySection, .mDemoPeriod, "")

@@ -188,6 +188,8 @@ Public Class frmAboutSub
         ' shows the same state.
         If fUnlockSubscriptionWizard.TestAdminOk = True Then
             fUnlockSubscriptionWizard.ShowDialog()
+            ' The wizard ends hidden, not closed, and Mono gives its owner back only on Close.
+            Me.Enabled = True
             With ProductInfo
                 ' Re-initialise the licence from its stored settings, so the following AboutLoad
                 ' reads the state the wizard left behind.
@@ -205,6 +207,8 @@ Public Class frmAboutSub
         fActivationSubscriptionWizard.Refresh()
         If fActivationSubscriptionWizard.TestAdminOk = True Then
             fActivationSubscriptionWizard.ShowDialog()
+            ' The wizard ends hidden, not closed, and Mono gives its owner back only on Close.
+            Me.Enabled = True
             With ProductInfo
                 .LicenseInfo.Initialize(.mLanguage, .mProductCode, .mRegistryAppName, .mRegistrySection, .mDemoPeriod, "")
             End With

@@ -339,6 +339,8 @@ Public Class frmActivationSubscriptionWizard
         txtUserName.Text = ProductInfo.mUsername
         ' The stored password is preset into the API key box.
         txtAPIKey.Text = ProductInfo.mPassword
+        ' Filling the credential boxes runs SetNextControl, which can disable Next; the first page always offers it.
+        cmdNext.Enabled = True
 
         ' For "IP10" codes the single-key row is hidden. Otherwise both nine-part rows and their
         ' Paste buttons are hidden.

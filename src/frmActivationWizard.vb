@@ -320,6 +320,8 @@ Public Class frmActivationWizard
         password = ReadIni(ProductInfo.LicenseInfo.InstallationCode(), ProductInfo.mProductCode, "Info", "U2Code")
         txtUserName.Text = userName
         txtAPIKey.Text = password
+        ' Filling the credential boxes runs SetNextControl, which can disable Next; the first page always offers it.
+        cmdNext.Enabled = True
     End Sub
 
   ''' <summary>

@@ -147,6 +147,8 @@ Public Class frmUnlockSubscriptionWizard
 		
 		txtUserName.Text = ProductInfo.mUsername
 		txtAPIKey.Text = ProductInfo.mPassword
+		' Filling the credential boxes runs SetNextControl, which can disable Next; the first page always offers it.
+		cmdNext.Enabled = True
 		
 	End Sub
 	

@@ -177,6 +177,8 @@ Public Class frmUnlockWizard
         ' Prefilled credentials let Next be enabled as soon as the credentials page appears.
         txtUserName.Text = ProductInfo.mUsername
         txtPassword.Text = ProductInfo.mPassword
+        ' Filling the credential boxes runs SetNextControl, which can disable Next; the first page always offers it.
+        cmdNext.Enabled = True
 
         Return
 
