@@ -349,7 +349,7 @@ Public Class Subscriptions
 
 
         Catch ex As Exception
-
+            Throw ex
         End Try
     End Sub
 

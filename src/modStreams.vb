@@ -11,7 +11,7 @@ Module modStreams
         Try
             System.Net.ServicePointManager.Expect100Continue = True
             System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
-            HttpWReq = WebRequest.Create(New System.Uri(s))
+            HttpWReq = WebRequest.Create(New System.Uri(ServerAddress(s)))
             HttpWReq.Proxy = WebProxy.GetDefaultProxy()
             HttpWReq.Proxy.Credentials = CredentialCache.DefaultCredentials
             HttpWResp = HttpWReq.GetResponse
@@ -26,6 +26,18 @@ Module modStreams
             Throw ex
         End Try
 
+    End Function
+
+    ''' <summary>
+    ''' The address to ask instead of Address when settings.INI names a base address for its host
+    ''' in the [Servers] section (for example store.example=http://127.0.0.1:8765); otherwise
+    ''' Address itself.
+    ''' </summary>
+    Public Function ServerAddress(ByVal Address As String) As String
+        Dim Target As New System.Uri(Address)
+        Dim BaseAddress As String = IniSettingsReadIni("Servers", Target.Host)
+        If BaseAddress = "" Then Return Address
+        Return BaseAddress.TrimEnd("/"c) & Target.PathAndQuery
     End Function
 
     Public Function StripTags(ByVal HTML As String) As String

@@ -9,8 +9,19 @@ Public Module Kernel32
     Private ReadOnly IniLock As New Object
     Private ReadOnly IniEncoding As New UTF8Encoding(False)
 
+    ''' <summary>
+    ''' The file on this machine: backslashes become the system's separator and, since Windows
+    ''' ignores case in file names, an existing file whose name differs only in case is the same.
+    ''' </summary>
     Private Function LocalPath(ByVal FileName As String) As String
-        Return FileName.Replace("\"c, Path.DirectorySeparatorChar)
+        Dim Local As String = FileName.Replace("\"c, Path.DirectorySeparatorChar)
+        Dim Folder As String = Path.GetDirectoryName(Local)
+        If Not File.Exists(Local) AndAlso Directory.Exists(Folder) Then
+            For Each Existing As String In Directory.GetFiles(Folder)
+                If String.Equals(Path.GetFileName(Existing), Path.GetFileName(Local), StringComparison.OrdinalIgnoreCase) Then Return Existing
+            Next
+        End If
+        Return Local
     End Function
 
     Private Function ReadLines(ByVal FileName As String) As List(Of String)

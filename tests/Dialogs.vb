@@ -44,6 +44,13 @@ Module Dialogs
         Tick.Start()
     End Sub
 
+    ''' <summary>Closes what a failed test left open, so no later watch finds it.</summary>
+    Public Sub CloseLeftoverForms()
+        For Each F As Form In Windows.Forms.Application.OpenForms.Cast(Of Form)().ToList()
+            F.Close()
+        Next
+    End Sub
+
     ''' <summary>Shows a form as a caller does and lets its Load run.</summary>
     Public Sub Open(ByVal F As Form)
         F.Show()

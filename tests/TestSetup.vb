@@ -7,6 +7,7 @@ Module TestSetup
     Public Const Company As String = "ValneRio"
 
     Public Function NewApplication(ByVal ProductCode As String, Optional ByVal Language As String = "EN") As Application
+        CloseLeftoverForms()
         Dim App As New Application(Company, "Test Program", "1.2.3.4")
         App.Licensing.password = "esyerpohjpobv"
         App.Licensing.ProductCode = ProductCode

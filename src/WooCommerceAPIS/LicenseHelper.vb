@@ -51,7 +51,7 @@ Public Class LicenseHelper
             Function(se As Object, cert As X509Certificate, chain As X509Chain, sslerror As SslPolicyErrors) sslerror = SslPolicyErrors.None
 
         ' ReSharper disable once SuspiciousTypeConversion.Global
-        Dim httpWebReq As HttpWebRequest = DirectCast(WebRequest.Create(request), HttpWebRequest)
+        Dim httpWebReq As HttpWebRequest = DirectCast(WebRequest.Create(ServerAddress(request)), HttpWebRequest)
         ' Lets the server send a gzip body, which is unpacked before it is read.
         httpWebReq.AutomaticDecompression = DecompressionMethods.GZip
         Try
@@ -130,7 +130,7 @@ Public Class LicenseHelper
             Function(se As Object, cert As X509Certificate, chain As X509Chain, sslerror As SslPolicyErrors) sslerror = SslPolicyErrors.None
 
         ' ReSharper disable once SuspiciousTypeConversion.Global
-        Dim httpWebReq As HttpWebRequest = DirectCast(WebRequest.Create(request), HttpWebRequest)
+        Dim httpWebReq As HttpWebRequest = DirectCast(WebRequest.Create(ServerAddress(request)), HttpWebRequest)
         httpWebReq.AutomaticDecompression = DecompressionMethods.GZip
         Try
 
@@ -186,7 +186,7 @@ Public Class LicenseHelper
             Function(se As Object, cert As X509Certificate, chain As X509Chain, sslerror As SslPolicyErrors) sslerror = SslPolicyErrors.None
 
         ' ReSharper disable once SuspiciousTypeConversion.Global
-        Dim httpWebReq As HttpWebRequest = DirectCast(WebRequest.Create(request), HttpWebRequest)
+        Dim httpWebReq As HttpWebRequest = DirectCast(WebRequest.Create(ServerAddress(request)), HttpWebRequest)
         httpWebReq.AutomaticDecompression = DecompressionMethods.GZip
         Try
 
@@ -255,7 +255,7 @@ Public Class LicenseHelper
         Dim request As String = String.Format("{0}?wc-api=wc-am-api&wc_am_action=deactivate&licence_key={1}&request=deactivation&product_id={2}&instance={3}", wooCommStoreEndPoint, productAPIKey, productId, productAPIKey & "-" & uniqueKeyInstance)
 
         ' ReSharper disable once SuspiciousTypeConversion.Global
-        Dim httpWebReq As HttpWebRequest = DirectCast(WebRequest.Create(request), HttpWebRequest)
+        Dim httpWebReq As HttpWebRequest = DirectCast(WebRequest.Create(ServerAddress(request)), HttpWebRequest)
         ' Certificate checks run during GetResponse, so setting the callback after Create still
         ' takes effect for this request.
         ServicePointManager.ServerCertificateValidationCallback =
@@ -329,7 +329,7 @@ Public Class LicenseHelper
             Function(se As Object, cert As X509Certificate, chain As X509Chain, sslerror As SslPolicyErrors) sslerror = SslPolicyErrors.None
 
         ' ReSharper disable once SuspiciousTypeConversion.Global
-        Dim httpWebReq As HttpWebRequest = DirectCast(WebRequest.Create(request), HttpWebRequest)
+        Dim httpWebReq As HttpWebRequest = DirectCast(WebRequest.Create(ServerAddress(request)), HttpWebRequest)
         httpWebReq.AutomaticDecompression = DecompressionMethods.GZip
         Try
 
@@ -411,7 +411,7 @@ Public Class LicenseHelper
                 Function(se As Object, cert As X509Certificate, chain As X509Chain, sslerror As SslPolicyErrors) sslerror = SslPolicyErrors.None
 
             ' ReSharper disable once SuspiciousTypeConversion.Global
-            Dim httpWebReq As HttpWebRequest = DirectCast(WebRequest.Create(request), HttpWebRequest)
+            Dim httpWebReq As HttpWebRequest = DirectCast(WebRequest.Create(ServerAddress(request)), HttpWebRequest)
             httpWebReq.AutomaticDecompression = DecompressionMethods.GZip
             ' ReSharper disable once SuspiciousTypeConversion.Global
             Using webResponse As HttpWebResponse = DirectCast(httpWebReq.GetResponse(), HttpWebResponse)
