@@ -226,8 +226,8 @@ Public Class PlanPoint
 
             If Visible = True Then
                 If CheckTime = True Then 'additional criterium
-                    If (CDate(Now.ToString("T")) >= CDate(Format(TimeLimit1, "long time"))) _
-                        And (CDate(Now.ToString("T")) < CDate(Format(TimeLimit2, "long time"))) Then
+                    If (CDate(Now.ToString("T")) >= CDate(Strings.Format(TimeLimit1, "long time"))) _
+                        And (CDate(Now.ToString("T")) < CDate(Strings.Format(TimeLimit2, "long time"))) Then
                         Visible = True
                     Else
                         Visible = False
