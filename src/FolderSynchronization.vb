@@ -113,8 +113,8 @@ Public Class FolderSynchronization
 
         Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
             Try
-                RaiseEvent FolderSyncEnd()
                 RaiseEvent onMessage("File synchronization done.", EventLogEntryType.Information)
+                RaiseEvent FolderSyncEnd()
             Catch ex As Exception
             End Try
         End Sub
@@ -166,8 +166,8 @@ Public Class FolderSynchronization
                                 ' Server names that resolve outside the local root are
                                 ' skipped, so they are neither recursed into nor used as copy
                                 ' targets.
-                                If ServerSubFolderList.Contains(ClientSubFolderName & ClientDirectory.Name) Then
-                                    ServerSubFolderList.Remove(ClientSubFolderName & ClientDirectory.Name)
+                                If ServerSubFolderList.Contains(IO.Path.GetFullPath(ClientSubFolderName & ClientDirectory.Name)) Then
+                                    ServerSubFolderList.Remove(IO.Path.GetFullPath(ClientSubFolderName & ClientDirectory.Name))
                                 End If
 
                                 If IncludeSubFolders Then
@@ -186,8 +186,8 @@ Public Class FolderSynchronization
                                 End If
                             Else
                                 If Not IsInsideLocalFolder(ClientSubFolderName & "\" & ClientDirectory.Name) Then Continue For
-                                If ServerSubFolderList.Contains(ClientSubFolderName & "\" & ClientDirectory.Name) Then
-                                    ServerSubFolderList.Remove(ClientSubFolderName & "\" & ClientDirectory.Name)
+                                If ServerSubFolderList.Contains(IO.Path.GetFullPath(ClientSubFolderName & "\" & ClientDirectory.Name)) Then
+                                    ServerSubFolderList.Remove(IO.Path.GetFullPath(ClientSubFolderName & "\" & ClientDirectory.Name))
                                 End If
 
                                 If IncludeSubFolders Then
@@ -263,7 +263,7 @@ Public Class FolderSynchronization
                             Else
                                 ServerFileName = _to & SubFolderName & "\" & ClientFile.Name
                             End If
-                            If FileList.Contains(ServerFileName) Then FileList.Remove(ServerFileName)
+                            If FileList.Contains(IO.Path.GetFullPath(ServerFileName)) Then FileList.Remove(IO.Path.GetFullPath(ServerFileName))
                         Next
 
                         If FileList.Count > 0 Then
@@ -396,13 +396,13 @@ Public Class FolderSynchronization
 
         ''' <summary>
         ''' True only for a path strictly below _to after full resolution, compared without
-        ''' regard to case. The trailing backslash keeps "C:\SyncOld\x" from matching "C:\Sync".
+        ''' regard to case. The trailing separator keeps "C:\SyncOld\x" from matching "C:\Sync".
         ''' The root itself and paths that cannot be resolved return False.
         ''' </summary>
         Private Function IsInsideLocalFolder(ByVal PathName As String) As Boolean
             Try
                 Dim BaseFolder As String = IO.Path.GetFullPath(_to)
-                If Not BaseFolder.EndsWith("\") Then BaseFolder = BaseFolder & "\"
+                If Not BaseFolder.EndsWith(IO.Path.DirectorySeparatorChar) Then BaseFolder = BaseFolder & IO.Path.DirectorySeparatorChar
                 Dim FullPath As String = IO.Path.GetFullPath(PathName)
                 Return FullPath.Length > BaseFolder.Length AndAlso FullPath.StartsWith(BaseFolder, StringComparison.OrdinalIgnoreCase)
             Catch ex As Exception
@@ -606,6 +606,7 @@ Public Class FolderSynchronization
                 If _Enabled = True AndAlso _RemoteFolder.Length > 0 And _LocalFolder.Length > 0 Then
                     _syncfolders = New clsSyncFolders
                     _syncfolders.Server = _iPointServer
+                    _syncfolders.ConnectionID = _ConnectionID
                     _syncfolders.ServerSyncFolder = _RemoteFolder
                     _syncfolders.LocalSyncFolder = _LocalFolder
                     _syncfolders.Start()
