@@ -978,12 +978,12 @@ SkipCheck:
     Private iPointActivated As Boolean
     Private iPointDeactivated As Boolean
 
-    Private Sub fAbout_iPointActivated() Handles fAbout.iPointActivated
+    Private Sub fAbout_iPointActivated() Handles fAbout.iPointActivated, fAboutSubscriptions.iPointActivated
         iPointActivated = True
         iPointDeactivated = False
     End Sub
 
-    Private Sub fAbout_iPointDeactivated() Handles fAbout.iPointDeactivated
+    Private Sub fAbout_iPointDeactivated() Handles fAbout.iPointDeactivated, fAboutSubscriptions.iPointDeactivated
         iPointActivated = False
         iPointDeactivated = True
     End Sub

@@ -11,10 +11,10 @@ Public Class Website
         On Error Resume Next
         ' VB treats Nothing as equal to "", so a Nothing url also opens the home page.
         If url = "" Then
-            System.Diagnostics.Process.Start("https://www.vendor.example")
+            OpenInBrowser("https://www.vendor.example")
 
         Else
-            System.Diagnostics.Process.Start(url)
+            OpenInBrowser(url)
 
         End If
 
@@ -48,7 +48,7 @@ Public Class Website
             End If
 
 
-            System.Diagnostics.Process.Start(SupportURL)
+            OpenInBrowser(SupportURL)
 
         Catch ex As Exception
             Throw ex
@@ -57,10 +57,21 @@ Public Class Website
     End Sub
     Public Sub CheckForUpdatesURL(ProductCode As String, Language As String, Version As String)
         Try
-            System.Diagnostics.Process.Start("https://users.vendor.example/versioncheck.aspx" & "?ProductCode=" & ProductCode & "&Language=" & Language & "&Version=" & Version)
+            OpenInBrowser("https://users.vendor.example/versioncheck.aspx" & "?ProductCode=" & ProductCode & "&Language=" & Language & "&Version=" & Version)
         Catch ex As Exception
             Throw ex
         End Try
 
+    End Sub
+    ''' <summary>
+    ''' Opens an address in the default browser. Mono's shell execute on Linux does not hand an
+    ''' address on to xdg-open, so there xdg-open is started with it directly.
+    ''' </summary>
+    Friend Shared Sub OpenInBrowser(ByVal Address As String)
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            System.Diagnostics.Process.Start("xdg-open", """" & Address & """")
+        Else
+            System.Diagnostics.Process.Start(Address)
+        End If
     End Sub
 End Class

@@ -108,7 +108,7 @@ Partial Public Class frmAbout
 		On Error Resume Next
 		
 		' The buy URL is opened with the shell's default handler.
-		Call System.Diagnostics.Process.Start(ParentObject.Licensing.ProductInfo.mBuyURL)
+		Call Website.OpenInBrowser(ParentObject.Licensing.ProductInfo.mBuyURL)
 	End Sub
 	
 	Private Sub cmdUnlockLic_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdUnlockLic.Click

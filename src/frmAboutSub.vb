@@ -59,7 +59,7 @@ Public Class frmAboutSub
 
     Private Sub cmdOrderLic_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOrderLic.Click
         On Error Resume Next
-        System.Diagnostics.Process.Start(ParentObject.Licensing.ProductInfo.mBuyURL)
+        Website.OpenInBrowser(ParentObject.Licensing.ProductInfo.mBuyURL)
     End Sub
 
     Private Sub cmdUnlockLic_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdUnlockLic.Click

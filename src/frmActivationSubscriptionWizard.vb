@@ -627,7 +627,7 @@ EndError:
         Dim OpenUrl As String = "https://www.vendor.example/my-account/api-keys/"
 
         ' The URL opens in the default browser. A failure to start it is ignored.
-        System.Diagnostics.Process.Start(OpenUrl)
+        Website.OpenInBrowser(OpenUrl)
 
 
     End Sub

@@ -24,7 +24,7 @@ Public Class AboutAndWizardTests
     End Sub
 
     <Fact>
-    Public Sub AboutBoxShowsTheProductAndItsTrial()
+    Public Sub AboutBoxShowsTheProductAndItsTrialAndOrderOpensTheBuyAddress()
         Dim App As Application = FreshProduct("DP30STD")
         Dim Product As String = "", Licence As String = "", Key As String = "", ActivateOn, UnlockOn As Boolean
         WhenShown(Of frmAbout)(Sub(F)
@@ -42,6 +42,16 @@ Public Class AboutAndWizardTests
         Assert.Equal("You can test this software for 15 days until " & App.Licensing.DemoEndDate() & ".", Licence)
         Assert.True(ActivateOn)
         Assert.False(UnlockOn)
+
+        Assert.Equal("https://www.vendor.example/software/datapoint/",
+                     BrowserOpens(Sub()
+                                      WhenShown(Of frmAbout)(Sub(F)
+                                                                 F.cmdOrderLic.PerformClick()
+                                                                 F.cmdClose.PerformClick()
+                                                             End Sub)
+                                      App.Licensing.ShowAbout(0, 0, 0, 0, "EN", False)
+                                      Rethrow()
+                                  End Sub))
     End Sub
 
     <Fact>

@@ -23,6 +23,24 @@ Module TestSetup
         Ini.DeleteIni("Software\" & Info.mRegistryAppName & "\" & Info.mRegistrySection, Nothing)
     End Sub
 
+    ''' <summary>
+    ''' Runs Action with the default browser pointed (through xdg-open's BROWSER setting) at a
+    ''' script that records the address, and returns the address it was asked to open.
+    ''' </summary>
+    Public Function BrowserOpens(ByVal Action As Action) As String
+        Dim Record As String = Path.Combine(Path.GetTempPath(), "browser-" & Guid.NewGuid().ToString("N") & ".txt")
+        Dim Browser As String = Record & ".sh"
+        File.WriteAllText(Browser, "#!/bin/sh" & vbLf & "printf '%s' ""$1"" > """ & Record & """" & vbLf)
+        Process.Start("chmod", "+x """ & Browser & """").WaitForExit()
+        Environment.SetEnvironmentVariable("BROWSER", Browser)
+        Action()
+        For i As Integer = 1 To 100
+            If File.Exists(Record) AndAlso New FileInfo(Record).Length > 0 Then Return File.ReadAllText(Record)
+            Threading.Thread.Sleep(50)
+        Next
+        Return Nothing
+    End Function
+
     Public Function ErrorNumber(ByVal Action As Action) As Integer
         Try
             Action()
