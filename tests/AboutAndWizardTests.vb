@@ -2,13 +2,6 @@ Imports System.Drawing
 
 Public Class AboutAndWizardTests
 
-    Private Shared Function FreshProduct(ByVal ProductCode As String) As Application
-        Dim App As Application = NewApplication(ProductCode)
-        ForgetProduct(App)
-        App.Licensing.IsDemo()
-        Return App
-    End Function
-
     Private Shared Function NewWizard(ByVal App As Application) As frmActivationWizard
         Dim W As New frmActivationWizard(App) With {.ProductInfo = App.Licensing.ProductInfo}
         Open(W)

@@ -6,13 +6,6 @@ Imports System.Reflection
 ''' </summary>
 Public Class HelperJobTests
 
-    Private Shared Function FreshProduct(ByVal ProductCode As String) As Application
-        Dim App As Application = NewApplication(ProductCode)
-        ForgetProduct(App)
-        App.Licensing.IsDemo()
-        Return App
-    End Function
-
     <Fact>
     Public Sub DataPointWithoutADongleStaysInItsTrial()
         Dim App As Application = FreshProduct("DP11STD")

@@ -13,13 +13,6 @@ Public Class LicenceServerTests
         LicenceServerStandIn.PointServers(StandIn.BaseAddress)
     End Sub
 
-    Private Shared Function FreshProduct(ByVal ProductCode As String) As Application
-        Dim App As Application = NewApplication(ProductCode)
-        ForgetProduct(App)
-        App.Licensing.IsDemo()
-        Return App
-    End Function
-
     Private Shared Function OnlineWizard(ByVal App As Application) As frmActivationWizard
         Dim W As New frmActivationWizard(App) With {.ProductInfo = App.Licensing.ProductInfo}
         Open(W)

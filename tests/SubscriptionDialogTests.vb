@@ -1,12 +1,5 @@
 Public Class SubscriptionDialogTests
 
-    Private Shared Function FreshProduct(ByVal ProductCode As String) As Application
-        Dim App As Application = NewApplication(ProductCode)
-        ForgetProduct(App)
-        App.Licensing.IsDemo()
-        Return App
-    End Function
-
     <Fact>
     Public Sub SubscriptionAboutBoxShowsTheProductAndItsTrial()
         Dim App As Application = FreshProduct("DP30STD")

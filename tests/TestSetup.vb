@@ -41,6 +41,14 @@ Module TestSetup
         Return Nothing
     End Function
 
+    ''' <summary>A product as on a machine that never ran it, its trial just started.</summary>
+    Public Function FreshProduct(ByVal ProductCode As String) As Application
+        Dim App As Application = NewApplication(ProductCode)
+        ForgetProduct(App)
+        App.Licensing.IsDemo()
+        Return App
+    End Function
+
     Public Function ErrorNumber(ByVal Action As Action) As Integer
         Try
             Action()
