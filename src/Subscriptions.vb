@@ -248,6 +248,8 @@ Public Class Subscriptions
 
                         End Try
 
+                    Else
+                        Throw New Exception("The store has no free server licence of product " & StoredProductID & " for this API key.")
                     End If
 
 

@@ -153,7 +153,8 @@ Public Class LicenceServerTests
         ForgetSubscription("DP30STD", Key)
 
         Dim ServerLicence As New Subscriptions()
-        ServerLicence.ActivateSubscription("alice", "KEY3", "MP40ENT", Key)
+        Assert.Equal("The store has no free server licence of product 270167 for this API key.",
+                     Record.Exception(Sub() ServerLicence.ActivateSubscription("alice", "KEY3", "MP40ENT", Key)).Message)
         Assert.Null(ReadIni(Key, "MP40ENT", "Info", "U2Code"))
         Assert.False(ServerLicence.IsSubscriptionActive("MP40ENT", Key))
     End Sub
