@@ -25,6 +25,8 @@ Public Class Reg2INI
             If Directory.Exists(INIFolder) = False Then
                 Directory.CreateDirectory(INIFolder)
             End If
+            ' The settings file there, whatever the case of its name, as Windows finds it: other parts write settings.INI
+            INIFile = If(Directory.GetFiles(INIFolder).FirstOrDefault(Function(Name) String.Equals(IO.Path.GetFileName(Name), "Settings.INI", StringComparison.OrdinalIgnoreCase)), INIFile)
         Catch ex As Exception
             INIFile = ""
         End Try

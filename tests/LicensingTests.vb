@@ -35,4 +35,24 @@ Public Class LicensingTests
         Assert.Equal(First.Licensing.DemoEndDate(), Second.Licensing.DemoEndDate())
     End Sub
 
+    <Fact>
+    Public Sub TheLicenceRecordStaysInASettingsFileTheServerSettingMadeFirst()
+        FreshProduct("DP30STD")
+        Dim Folder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), Company)
+        Dim Existing As String = Directory.GetFiles(Folder).Single(Function(Name) Path.GetFileName(Name).ToUpperInvariant() = "SETTINGS.INI")
+        File.Move(Existing, Existing & ".kept")
+        Try
+            LicenceServerStandIn.PointServers("http://127.0.0.1:1")
+            Dim Ini As New Reg2INI(Company)
+            Ini.WriteIni("Software\Test", "ICode", "A record")
+            Ini.Check("Software\Test")
+            Assert.Equal("A record", Ini.ReadIni("Software\Test", "ICode"))
+        Finally
+            For Each Made As String In Directory.GetFiles(Folder).Where(Function(Name) Path.GetFileName(Name).ToUpperInvariant() = "SETTINGS.INI")
+                File.Delete(Made)
+            Next
+            File.Move(Existing & ".kept", Existing)
+        End Try
+    End Sub
+
 End Class
