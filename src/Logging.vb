@@ -50,7 +50,11 @@ Public Class Logging
                 If Not EventLog.SourceExists(AppName) Then
                     EventLog.CreateEventSource(AppName, LogName)
                     objEventLog.Source = AppName
-                    objEventLog.ModifyOverflowPolicy(OverflowAction.OverwriteAsNeeded, 7)
+                    ' Mono's event log cannot change the overflow policy; the entry is logged all the same
+                    Try
+                        objEventLog.ModifyOverflowPolicy(OverflowAction.OverwriteAsNeeded, 7)
+                    Catch ex As NotSupportedException
+                    End Try
                 End If
             End If
             'Log the entry

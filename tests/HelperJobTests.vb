@@ -153,11 +153,10 @@ Public Class HelperJobTests
     <Fact>
     Public Sub EventLogReportsWhetherItWrote()
         Dim Log As New Logging("ValneRio", "Event Test", "1.0")
-        ' The first call registers the source; Mono's event log cannot change the overflow policy
-        ' that follows, so only later calls write.
-        Log.WriteToEventLog("Registering", "ValneRio Event Test", EventLogEntryType.Information, "Application")
+        Dim Source As String = "ValneRio Event Test " & Guid.NewGuid().ToString("N")
         Dim Entry As String = "An entry " & Guid.NewGuid().ToString("N")
-        Assert.True(Log.WriteToEventLog(Entry, "ValneRio Event Test", EventLogEntryType.Warning, "Application"))
+        Assert.False(EventLog.SourceExists(Source))
+        Assert.True(Log.WriteToEventLog(Entry, Source, EventLogEntryType.Warning, "Application"))
         Assert.Contains(Entry, New EventLog("Application").Entries.Cast(Of EventLogEntry)().Select(Function(E) E.Message))
         Assert.False(New Logging("ValneRio", "Event Test", "1.0").WriteToEventLog("An entry", "", EventLogEntryType.Information, "Application"))
     End Sub
