@@ -651,11 +651,11 @@ Public Class FolderSynchronization
         Try
             _tmrRun.Stop()
             If Now >= NextSynchronization Then
-                SynchronizeFolder()
                 ' The sentinel stays in place until FolderSyncEnd recalculates the time. If no
                 ' pass was started, no further run happens until CalculateNextSynchronization
                 ' is called again.
                 _NextSynchronization = New Date(9999, 12, 31)
+                SynchronizeFolder()
             End If
         Catch ex As Exception
         Finally

@@ -114,6 +114,24 @@ Public Class FolderSynchronizationTests
     End Sub
 
     <Fact>
+    Public Sub EveryTimerPassIsFollowedByARealNextTime()
+        ServerFile("a.txt", 10, #1/2/2020 10:00:00 AM#)
+        Dim Sync As FolderSynchronization = NewSynchronization()
+        Sync.StartTimer()
+        For Passes As Integer = 1 To 8
+            Dim Due As Date = Now
+            Sync.NextSynchronization = Due
+            Dim Waited As Integer = 0
+            Do While (Sync.NextSynchronization = Due OrElse Sync.NextSynchronization = New Date(9999, 12, 31)) AndAlso Waited < 3000
+                Threading.Thread.Sleep(20)
+                Waited += 20
+            Loop
+            Assert.InRange(Sync.NextSynchronization, Due.AddTicks(1), Due.AddHours(1))
+        Next
+        Sync.StopTimer()
+    End Sub
+
+    <Fact>
     Public Sub APassCopiesChangesAndRemovesWhatTheServerDropped()
         ServerFile("keep.txt", 10, #1/1/2020#)
         Dim Changed As String = ServerFile("changed.txt", 10, #1/1/2020#)
