@@ -48,9 +48,7 @@ Public Class LicensingTests
             Ini.Check("Software\Test")
             Assert.Equal("A record", Ini.ReadIni("Software\Test", "ICode"))
         Finally
-            For Each Made As String In Directory.GetFiles(Folder).Where(Function(Name) Path.GetFileName(Name).ToUpperInvariant() = "SETTINGS.INI")
-                File.Delete(Made)
-            Next
+            File.Delete(Path.Combine(Folder, "settings.INI"))
             File.Move(Existing & ".kept", Existing)
         End Try
     End Sub
