@@ -240,7 +240,7 @@ Public Class frmActivationSubscriptionWizard
 
         Name = Me.ActiveControl.Name
 
-        If (Name = "txtKeyPart1") Or (Name = "txtKeyPart2") Or (Name = "txtKeyPart3") Or (Name = "txtKeyPart4") Or (Name = "txtKeyPart5") Then
+        If (Name = "txtKeyPart1") Or (Name = "txtKeyPart2") Or (Name = "txtKeyPart3") Or (Name = "txtKeyPart4") Or (Name = "txtKeyPart5") Or (Name = "cmdPaste") Then
             strTemp = txtKeyPart1.Text & txtKeyPart2.Text & txtKeyPart3.Text & txtKeyPart4.Text & txtKeyPart5.Text
         ElseIf (Name = "txtUserName") Then
             strTemp = txtUserName.Text

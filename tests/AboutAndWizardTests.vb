@@ -123,6 +123,20 @@ Public Class AboutAndWizardTests
     End Sub
 
     <Fact>
+    Public Sub PastingAWholeKeyLetsTheSubscriptionWizardGoOn()
+        Dim App As Application = FreshProduct("DP30STD")
+        Dim W As New frmActivationSubscriptionWizard(App) With {.ProductInfo = App.Licensing.ProductInfo}
+        Open(W)
+        ToKeyEntry(W)
+        Clipboard.SetText("ABCDE-FGHIJ-KLMNO-PQRST-UVWXY")
+        W.cmdPaste.Select()
+        W.cmdPaste.PerformClick()
+        Assert.Equal("UVWXY", W.txtKeyPart5.Text)
+        Assert.True(W.cmdNext.Enabled)
+        W.Close()
+    End Sub
+
+    <Fact>
     Public Sub WizardStepsFollowTheChosenOptions()
         Dim App As Application = FreshProduct("DP30STD")
         Dim W As frmActivationWizard = NewWizard(App)
