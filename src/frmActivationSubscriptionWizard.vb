@@ -647,7 +647,7 @@ EndError:
             .ProxyServer = IniSettingsReadIni("Proxy", "ProxyServer", False)
             val = IniSettingsReadIni("Proxy", "ProxyPort", False)
             If val IsNot Nothing Then
-                If IsNumeric(0) Then .ProxyPort = CStr(val)
+                If IsNumeric(val) Then .ProxyPort = CStr(val)
             End If
             val = IniSettingsReadIni("Proxy", "ProxyAuthentication", False)
             If val IsNot Nothing Then
@@ -669,6 +669,7 @@ EndError:
             IniSettingsWriteIni("Proxy", "Password", objProxy.Password, True)
         End If
 
+        objProxy.Dispose()
         objProxy = Nothing
 
     End Sub

@@ -283,7 +283,7 @@ Public Class frmUnlockSubscriptionWizard
             .ProxyServer = IniSettingsReadIni("Proxy", "ProxyServer", False)
             sTemp = IniSettingsReadIni("Proxy", "ProxyPort", False)
             If sTemp IsNot Nothing Then
-                If IsNumeric(0) Then
+                If IsNumeric(sTemp) Then
                     .ProxyPort = sTemp
                 End If
             End If
@@ -316,6 +316,7 @@ Public Class frmUnlockSubscriptionWizard
 
         End If
 
+        frm.Dispose()
         frm = Nothing
         '
     End Sub
