@@ -66,8 +66,9 @@ Module modIniSettings
         Dim INIFile As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\ValneRio" & "\settings.INI"
         If INIFile.Length > 0 Then
             Dim temp As String
-            temp = Space(255)
-            Dim size As Integer = GetPrivateProfileString(Section, Key, "", temp, 255, INIFile)
+            ' Room for long values: an encrypted value's Base64 form is far longer than its text
+            temp = Space(32767)
+            Dim size As Integer = GetPrivateProfileString(Section, Key, "", temp, 32767, INIFile)
             If Not size = 0 Then IniSettingsReadIni = Microsoft.VisualBasic.Left(temp, size)
 
             If (IniSettingsReadIni IsNot Nothing) Then

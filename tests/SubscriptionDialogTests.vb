@@ -31,6 +31,8 @@ Public Class SubscriptionDialogTests
     Public Sub SubscriptionActivationManualRequestAndProxySettings()
         Dim App As Application = FreshProduct("DP30STD")
         Dim Request As String = "", Shown As New List(Of Object)
+        ' Long enough that its encrypted form is longer than 254 characters.
+        Dim Password As String = New String("p"c, 100)
         WhenShown(Of frmAboutSub)(Sub(A)
                                       WhenShown(Of frmActivationSubscriptionWizard)(
                                           Sub(W)
@@ -40,7 +42,7 @@ Public Class SubscriptionDialogTests
                                                                          P.ProxyPort = "3128"
                                                                          P.ProxyAuthentication = True
                                                                          P.Username = "proxyuser"
-                                                                         P.Password = "proxypass"
+                                                                         P.Password = Password
                                                                          P.cmdOK.PerformClick()
                                                                      End Sub)
                                               W.ButtonProxy.PerformClick()
@@ -62,9 +64,9 @@ Public Class SubscriptionDialogTests
         App.Licensing.ShowAboutSubscriptions(0, 0, 0, 0, "EN", False)
         Rethrow()
         Assert.Contains("Your computer key is " & App.Licensing.ComputerKeyV2, Request)
-        Assert.Equal(New Object() {True, "http://proxy.test", "3128", True, "proxyuser", "proxypass"}, Shown.ToArray())
+        Assert.Equal(New Object() {True, "http://proxy.test", "3128", True, "proxyuser", Password}, Shown.ToArray())
         Assert.Equal("3128", IniSettingsReadIni("Proxy", "ProxyPort"))
-        Assert.NotEqual("proxypass", IniSettingsReadIni("Proxy", "Password"))
+        Assert.NotEqual(Password, IniSettingsReadIni("Proxy", "Password"))
         IniSettingsWriteIni("Proxy", Nothing, Nothing, False)
     End Sub
 
