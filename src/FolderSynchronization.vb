@@ -359,22 +359,24 @@ Public Class FolderSynchronization
                             StatusWritten = True
                         End If
                         If IO.File.Exists(ClientFileName) Then IO.File.Delete(ClientFileName)
-                        Dim fs As New IO.FileStream(ClientFileName, System.IO.FileMode.Create, System.IO.FileAccess.Write)
-                        Dim buffer As Byte()
-                        Do
-                            ' The offset advances by BufferSize, not by the bytes returned.
-                            ' The server must therefore return exactly BufferSize bytes for
-                            ' every chunk except the last. An empty chunk ends the loop, so a
-                            ' zero-byte file ends after one read.
-                            buffer = Server.GetFile(_connectionID, f.FullName, transferredBytes, BufferSize)
-                            If buffer.Length = 0 Then
-                                fs.Write(buffer, 0, 0)
-                            Else
-                                fs.Write(buffer, 0, buffer.Length)
-                                transferredBytes += BufferSize
-                            End If
-                        Loop While buffer.Length <> 0
-                        fs.Close()
+                        ' Each attempt copies the file from its start.
+                        transferredBytes = 0
+                        Using fs As New IO.FileStream(ClientFileName, System.IO.FileMode.Create, System.IO.FileAccess.Write)
+                            Dim buffer As Byte()
+                            Do
+                                ' The offset advances by BufferSize, not by the bytes returned.
+                                ' The server must therefore return exactly BufferSize bytes for
+                                ' every chunk except the last. An empty chunk ends the loop, so a
+                                ' zero-byte file ends after one read.
+                                buffer = Server.GetFile(_connectionID, f.FullName, transferredBytes, BufferSize)
+                                If buffer.Length = 0 Then
+                                    fs.Write(buffer, 0, 0)
+                                Else
+                                    fs.Write(buffer, 0, buffer.Length)
+                                    transferredBytes += BufferSize
+                                End If
+                            Loop While buffer.Length <> 0
+                        End Using
                         IO.File.SetCreationTimeUtc(ClientFileName, CreationTimeUTC)
                         IO.File.SetLastAccessTimeUtc(ClientFileName, LastAccessTimeUTC)
                         IO.File.SetLastWriteTimeUtc(ClientFileName, LastWriteTimeUTC)

@@ -132,6 +132,20 @@ Public Class FolderSynchronizationTests
     End Sub
 
     <Fact>
+    Public Sub AFailedCopyLetsGoOfTheLocalFile()
+        Dim Held As String = ServerFile("held.txt", 10, #1/1/2020#)
+        Dim Sync As FolderSynchronization = NewSynchronization()
+        Using New FileStream(Held, FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+            Pass(Sync)
+        End Using
+        Assert.Contains(Messages, Function(Message) Message.StartsWith("Synchronization of file ") AndAlso Message.Contains("held.txt failed"))
+        Using File.Open(Path.Combine(Local, "held.txt"), FileMode.Open, FileAccess.ReadWrite, FileShare.None)
+        End Using
+        Pass(Sync)
+        AssertSame("held.txt", "held.txt")
+    End Sub
+
+    <Fact>
     Public Sub APassCopiesChangesAndRemovesWhatTheServerDropped()
         ServerFile("keep.txt", 10, #1/1/2020#)
         Dim Changed As String = ServerFile("changed.txt", 10, #1/1/2020#)
