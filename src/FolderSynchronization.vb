@@ -358,7 +358,11 @@ Public Class FolderSynchronization
                             RaiseEvent onMessage("Synchronizing file: " & ClientFileName, EventLogEntryType.Information)
                             StatusWritten = True
                         End If
-                        If IO.File.Exists(ClientFileName) Then IO.File.Delete(ClientFileName)
+                        If IO.File.Exists(ClientFileName) Then
+                            ' A read-only attribute copied from the server would make the delete fail.
+                            IO.File.SetAttributes(ClientFileName, IO.FileAttributes.Normal)
+                            IO.File.Delete(ClientFileName)
+                        End If
                         ' Each attempt copies the file from its start.
                         transferredBytes = 0
                         Using fs As New IO.FileStream(ClientFileName, System.IO.FileMode.Create, System.IO.FileAccess.Write)
@@ -417,6 +421,10 @@ Public Class FolderSynchronization
             Try
                 For Retry = 0 To MaxRetries - 1
                     Try
+                        ' Read-only files, as copied from the server, would make the delete fail.
+                        For Each FileName As String In System.IO.Directory.GetFiles(DirectoryName, "*", IO.SearchOption.AllDirectories)
+                            System.IO.File.SetAttributes(FileName, IO.FileAttributes.Normal)
+                        Next
                         System.IO.Directory.Delete(DirectoryName, True)
                         Exit For
                     Catch ex As Exception
@@ -437,6 +445,7 @@ Public Class FolderSynchronization
                         ' Raised before each attempt, so the message also appears when the
                         ' delete then fails.
                         RaiseEvent onMessage("File " & FileName & " deleted.", EventLogEntryType.Information)
+                        System.IO.File.SetAttributes(FileName, IO.FileAttributes.Normal)
                         System.IO.File.Delete(FileName)
                         Exit For
                     Catch ex As Exception
