@@ -139,6 +139,7 @@ Public Class FolderSynchronization
                 Dim ServerSubFolderList As New ArrayList
                 For Retry = 0 To MaxRetries - 1
                     Try
+                        ServerSubFolderList.Clear()
                         If SubFolderName = "" Then
                             ServerSubFolderName = FolderName
                             ClientSubFolderName = _to
