@@ -651,7 +651,8 @@ Public Class FolderSynchronization
     End Sub
 
     Sub StopTimer()
-        ' Clearing the WithEvents field detaches the Elapsed handler.
+        ' Clearing the WithEvents field detaches the Elapsed handler; disposing stops the timer.
+        If _tmrRun IsNot Nothing Then _tmrRun.Dispose()
         _tmrRun = Nothing
     End Sub
 
