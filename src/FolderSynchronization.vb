@@ -130,16 +130,16 @@ Public Class FolderSynchronization
             If _from = "" Then Exit Sub
             If _to = "" Then Exit Sub
 
-            Dim ClientDirectory As IPoint.IODirectoryInfo = Nothing, ServerDirectory As IPoint.IODirectoryInfo
+            Dim ServerSubDirectory As IPoint.IODirectoryInfo = Nothing, ServerDirectory As IPoint.IODirectoryInfo
             Dim ClientSubFolderInfo As IO.DirectoryInfo, ServerSubFolderName As String, ClientSubFolderName As String
             Dim Retry As Integer = 0
             Try
                 ' Holds full paths of the existing local subfolders. Each one the server also
                 ' has is removed, and whatever remains is deleted below.
-                Dim ServerSubFolderList As New ArrayList
+                Dim ClientSubFolderList As New ArrayList
                 For Retry = 0 To MaxRetries - 1
                     Try
-                        ServerSubFolderList.Clear()
+                        ClientSubFolderList.Clear()
                         If SubFolderName = "" Then
                             ServerSubFolderName = FolderName
                             ClientSubFolderName = _to
@@ -154,21 +154,21 @@ Public Class FolderSynchronization
                         End If
                         Dim ClientDirectoryInfo As New IO.DirectoryInfo(ClientSubFolderName)
                         For Each ClientSubFolderInfo In ClientDirectoryInfo.GetDirectories
-                            ServerSubFolderList.Add(ClientSubFolderInfo.FullName)
+                            ClientSubFolderList.Add(ClientSubFolderInfo.FullName)
                         Next
 
-                        For Each ClientDirectory In ServerDirectory.GetDirectories
+                        For Each ServerSubDirectory In ServerDirectory.GetDirectories
                             If SubFolderName = "" Then
                                 ' At the top level ClientSubFolderName is _to, which already
                                 ' ends in a backslash. Deeper down it has none, so one is
                                 ' inserted. For example, "C:\Sync\" plus "A\B" plus "C" gives
                                 ' "C:\Sync\A\B\C".
-                                If Not IsInsideLocalFolder(ClientSubFolderName & ClientDirectory.Name) Then Continue For
+                                If Not IsInsideLocalFolder(ClientSubFolderName & ServerSubDirectory.Name) Then Continue For
                                 ' Server names that resolve outside the local root are
                                 ' skipped, so they are neither recursed into nor used as copy
                                 ' targets.
-                                If ServerSubFolderList.Contains(IO.Path.GetFullPath(ClientSubFolderName & ClientDirectory.Name)) Then
-                                    ServerSubFolderList.Remove(IO.Path.GetFullPath(ClientSubFolderName & ClientDirectory.Name))
+                                If ClientSubFolderList.Contains(IO.Path.GetFullPath(ClientSubFolderName & ServerSubDirectory.Name)) Then
+                                    ClientSubFolderList.Remove(IO.Path.GetFullPath(ClientSubFolderName & ServerSubDirectory.Name))
                                 End If
 
                                 If IncludeSubFolders Then
@@ -176,41 +176,41 @@ Public Class FolderSynchronization
                                         ' A failing subfolder has already reported itself
                                         ' through onMessage. Swallowing its exception here
                                         ' lets its siblings still be synchronized.
-                                        SynchronizeFolder(FolderName, False, ClientDirectory.Name)
+                                        SynchronizeFolder(FolderName, False, ServerSubDirectory.Name)
                                     Catch ex As Exception
                                     End Try
                                 Else
                                     Try
-                                        SynchronizeFolder(FolderName, True, ClientDirectory.Name)
+                                        SynchronizeFolder(FolderName, True, ServerSubDirectory.Name)
                                     Catch ex As Exception
                                     End Try
                                 End If
                             Else
-                                If Not IsInsideLocalFolder(ClientSubFolderName & "\" & ClientDirectory.Name) Then Continue For
-                                If ServerSubFolderList.Contains(IO.Path.GetFullPath(ClientSubFolderName & "\" & ClientDirectory.Name)) Then
-                                    ServerSubFolderList.Remove(IO.Path.GetFullPath(ClientSubFolderName & "\" & ClientDirectory.Name))
+                                If Not IsInsideLocalFolder(ClientSubFolderName & "\" & ServerSubDirectory.Name) Then Continue For
+                                If ClientSubFolderList.Contains(IO.Path.GetFullPath(ClientSubFolderName & "\" & ServerSubDirectory.Name)) Then
+                                    ClientSubFolderList.Remove(IO.Path.GetFullPath(ClientSubFolderName & "\" & ServerSubDirectory.Name))
                                 End If
 
                                 If IncludeSubFolders Then
                                     Try
-                                        SynchronizeFolder(FolderName, False, SubFolderName & "\" & ClientDirectory.Name)
+                                        SynchronizeFolder(FolderName, False, SubFolderName & "\" & ServerSubDirectory.Name)
                                     Catch ex As Exception
                                     End Try
                                 Else
                                     Try
-                                        SynchronizeFolder(FolderName, True, SubFolderName & "\" & ClientDirectory.Name)
+                                        SynchronizeFolder(FolderName, True, SubFolderName & "\" & ServerSubDirectory.Name)
                                     Catch ex As Exception
                                     End Try
                                 End If
                             End If
                         Next
 
-                        If ServerSubFolderList.Count > 0 Then
-                            For i2 As Integer = 0 To ServerSubFolderList.Count - 1
+                        If ClientSubFolderList.Count > 0 Then
+                            For i As Integer = 0 To ClientSubFolderList.Count - 1
                                 Try
                                     ' Deletes recursively, removing the whole local tree of a
                                     ' folder the server no longer lists.
-                                    DirectoryDelete(ServerSubFolderList(i2))
+                                    DirectoryDelete(ClientSubFolderList(i))
                                 Catch ex As Exception
                                 End Try
                             Next
@@ -242,7 +242,7 @@ Public Class FolderSynchronization
             Try
                 For Retry = 0 To MaxRetries - 1
                     Try
-                        Dim ClientFile As IPoint.IOFileInfo, ServerFileName As String
+                        Dim ServerFile As IPoint.IOFileInfo, ClientFileName As String
                         Dim FileList As New ArrayList
                         Dim ClientSubFolderName As String
 
@@ -258,39 +258,39 @@ Public Class FolderSynchronization
                             FileList.Add(f.FullName)
                         Next
 
-                        For Each ClientFile In dir.GetFiles
+                        For Each ServerFile In dir.GetFiles
                             If SubFolderName = "" Then
-                                ServerFileName = _to & ClientFile.Name
+                                ClientFileName = _to & ServerFile.Name
                             Else
-                                ServerFileName = _to & SubFolderName & "\" & ClientFile.Name
+                                ClientFileName = _to & SubFolderName & "\" & ServerFile.Name
                             End If
-                            If FileList.Contains(IO.Path.GetFullPath(ServerFileName)) Then FileList.Remove(IO.Path.GetFullPath(ServerFileName))
+                            If FileList.Contains(IO.Path.GetFullPath(ClientFileName)) Then FileList.Remove(IO.Path.GetFullPath(ClientFileName))
                         Next
 
                         If FileList.Count > 0 Then
-                            For i1 As Integer = 0 To FileList.Count - 1
+                            For i As Integer = 0 To FileList.Count - 1
                                 Try
-                                    If IO.File.Exists(FileList(i1)) Then
-                                        FileDelete(FileList(i1))
+                                    If IO.File.Exists(FileList(i)) Then
+                                        FileDelete(FileList(i))
                                     End If
                                 Catch ex As Exception
                                 End Try
                             Next
                         End If
 
-                        For Each ClientFile In dir.GetFiles
+                        For Each ServerFile In dir.GetFiles
                             If SubFolderName = "" Then
-                                ServerFileName = _to & ClientFile.Name
+                                ClientFileName = _to & ServerFile.Name
                             Else
-                                ServerFileName = _to & SubFolderName & "\" & ClientFile.Name
+                                ClientFileName = _to & SubFolderName & "\" & ServerFile.Name
                             End If
                             ' Copy targets built from server names are checked against the
                             ' local root. Deletion candidates come from the local listing and
                             ' need no check.
-                            If Not IsInsideLocalFolder(ServerFileName) Then Continue For
-                            If Not IO.File.Exists(ServerFileName) Then
+                            If Not IsInsideLocalFolder(ClientFileName) Then Continue For
+                            If Not IO.File.Exists(ClientFileName) Then
                                 Try
-                                    SynchronizeFile(ClientFile, ServerFileName)
+                                    SynchronizeFile(ServerFile, ClientFileName)
                                 Catch ex As Exception
                                 End Try
                             Else
@@ -300,17 +300,17 @@ Public Class FolderSynchronization
                                 ' apart on the same day, so nothing is copied. 23:59:59.9
                                 ' against 00:00:00.3 the next day is 0.4 s apart but falls on
                                 ' different dates, so the file is copied.
-                                Dim LastWriteTimeUTC = IO.File.GetLastWriteTimeUtc(ServerFileName)
-                                If ClientFile.LastWriteTimeUTC <> LastWriteTimeUTC Then
-                                    If ClientFile.LastWriteTimeUTC.Year <> LastWriteTimeUTC.Year Or ClientFile.LastWriteTimeUTC.Month <> LastWriteTimeUTC.Month Or ClientFile.LastWriteTimeUTC.Day <> LastWriteTimeUTC.Day Then
+                                Dim LastWriteTimeUTC = IO.File.GetLastWriteTimeUtc(ClientFileName)
+                                If ServerFile.LastWriteTimeUTC <> LastWriteTimeUTC Then
+                                    If ServerFile.LastWriteTimeUTC.Year <> LastWriteTimeUTC.Year Or ServerFile.LastWriteTimeUTC.Month <> LastWriteTimeUTC.Month Or ServerFile.LastWriteTimeUTC.Day <> LastWriteTimeUTC.Day Then
                                         Try
-                                            SynchronizeFile(ClientFile, ServerFileName)
+                                            SynchronizeFile(ServerFile, ClientFileName)
                                         Catch ex As Exception
                                         End Try
                                     Else
-                                        If Math.Abs(ClientFile.LastWriteTimeUTC.Subtract(LastWriteTimeUTC).TotalSeconds) > 1 Then
+                                        If Math.Abs(ServerFile.LastWriteTimeUTC.Subtract(LastWriteTimeUTC).TotalSeconds) > 1 Then
                                             Try
-                                                SynchronizeFile(ClientFile, ServerFileName)
+                                                SynchronizeFile(ServerFile, ClientFileName)
                                             Catch ex As Exception
                                             End Try
                                         End If
