@@ -217,17 +217,17 @@ Public Class frmActivationSubscriptionWizard
 
         'Paste the users private key from the clibboard
 
-        Dim tempStr2 As String
-        tempStr2 = Clipboard.GetText()
+        Dim ClipBoardText As String
+        ClipBoardText = Clipboard.GetText()
 
         ' Mid is 1-based and expects "ABCDE-FGHIJ-KLMNO-PQRST-UVWXY": groups start at 1, 7, 13, 19
         ' and 25, skipping the dashes at 6, 12, 18 and 24. When the clipboard text is too short,
         ' Mid returns "" and the trailing boxes stay empty.
-        txtKeyPart1.Text = Mid(tempStr2, 1, 5)
-        txtKeyPart2.Text = Mid(tempStr2, 7, 5)
-        txtKeyPart3.Text = Mid(tempStr2, 13, 5)
-        txtKeyPart4.Text = Mid(tempStr2, 19, 5)
-        txtKeyPart5.Text = Mid(tempStr2, 25, 5)
+        txtKeyPart1.Text = Mid(ClipBoardText, 1, 5)
+        txtKeyPart2.Text = Mid(ClipBoardText, 7, 5)
+        txtKeyPart3.Text = Mid(ClipBoardText, 13, 5)
+        txtKeyPart4.Text = Mid(ClipBoardText, 19, 5)
+        txtKeyPart5.Text = Mid(ClipBoardText, 25, 5)
 
     End Sub
 
@@ -235,20 +235,18 @@ Public Class frmActivationSubscriptionWizard
         On Error Resume Next
 
         Dim Name As String
-        Dim strTemp As String
-        Dim intTemp As Short
+        Dim EnteredText As String
 
         Name = Me.ActiveControl.Name
 
         If (Name = "txtKeyPart1") Or (Name = "txtKeyPart2") Or (Name = "txtKeyPart3") Or (Name = "txtKeyPart4") Or (Name = "txtKeyPart5") Or (Name = "cmdPaste") Then
-            strTemp = txtKeyPart1.Text & txtKeyPart2.Text & txtKeyPart3.Text & txtKeyPart4.Text & txtKeyPart5.Text
+            EnteredText = txtKeyPart1.Text & txtKeyPart2.Text & txtKeyPart3.Text & txtKeyPart4.Text & txtKeyPart5.Text
         ElseIf (Name = "txtUserName") Then
-            strTemp = txtUserName.Text
+            EnteredText = txtUserName.Text
         End If
 
-        intTemp = Len(strTemp)
         ' Each box has MaxLength 5, so the total reaches 25 only when all five boxes are full.
-        If intTemp = 25 Then cmdNext.Enabled = True Else cmdNext.Enabled = False
+        If Len(EnteredText) = 25 Then cmdNext.Enabled = True Else cmdNext.Enabled = False
 
 
     End Sub
@@ -533,10 +531,7 @@ EndError:
         End Try
 
     End Function
-    ''' <summary>
-    ''' This handles txtAPIKey despite its name.
-    ''' </summary>
-    Private Sub txtPassword_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtAPIKey.TextChanged
+    Private Sub txtAPIKey_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtAPIKey.TextChanged
         SetNextControl()
     End Sub
 

@@ -532,7 +532,7 @@ MyError:
         End Try
   End Function
 
-    Private Sub txtPassword_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtAPIKey.TextChanged
+    Private Sub txtAPIKey_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtAPIKey.TextChanged
         SetNextControl()
     End Sub
 
