@@ -185,7 +185,7 @@ Partial Public Class frmAbout
 	End Sub
 	
 	Public Sub AboutLoad(ByRef ProductInfo As PPLICProductInfo)
-		Dim ButtonText As String
+		Dim Msg As String
 		
 		On Error Resume Next
 		
@@ -216,11 +216,11 @@ Partial Public Class frmAbout
             ' An end date is appended only when it is later than this cutoff. Otherwise only the
             ' licensed message is shown.
             If ProductInfo.LicenseInfo.LicenseEndDate > #1/1/2000# Then
-                ButtonText = ProductInfo.mMessages.GetMessage(ProductInfo.mLanguage, 10005)
+                Msg = ProductInfo.mMessages.GetMessage(ProductInfo.mLanguage, 10005)
                 ' Under Option Strict Off the date is converted to text using the current
                 ' culture's format.
-                ButtonText = Replace(ButtonText, "%d", ProductInfo.LicenseInfo.LicenseEndDate)
-                lblLicensedTo.Text = lblLicensedTo.Text & vbNewLine & ButtonText
+                Msg = Replace(Msg, "%d", ProductInfo.LicenseInfo.LicenseEndDate)
+                lblLicensedTo.Text = lblLicensedTo.Text & vbNewLine & Msg
             End If
         ElseIf ProductInfo.LicenseInfo.IsUnlocked Then
             lblLicensedTo.Text = ProductInfo.mMessages.GetMessage(ProductInfo.mLanguage, 10008) & vbNewLine & _
@@ -231,11 +231,11 @@ Partial Public Class frmAbout
             ' The trial counts as running through its end date, since the comparison includes
             ' equality.
             If Now <= ProductInfo.LicenseInfo.DemoEndDate Then
-                ButtonText = ProductInfo.mMessages.GetMessage(ProductInfo.mLanguage, 10006)
+                Msg = ProductInfo.mMessages.GetMessage(ProductInfo.mLanguage, 10006)
                 ' The message uses %n for the trial length and %d for the trial end date.
-                ButtonText = Replace(ButtonText, "%n", ProductInfo.LicenseInfo.DemoPeriod)
-                ButtonText = Replace(ButtonText, "%d", ProductInfo.LicenseInfo.DemoEndDate)
-                lblLicensedTo.Text = ButtonText
+                Msg = Replace(Msg, "%n", ProductInfo.LicenseInfo.DemoPeriod)
+                Msg = Replace(Msg, "%d", ProductInfo.LicenseInfo.DemoEndDate)
+                lblLicensedTo.Text = Msg
             Else
                 lblLicensedTo.Text = ProductInfo.mMessages.GetMessage(ProductInfo.mLanguage, 10007)
             End If

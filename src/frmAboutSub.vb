@@ -127,26 +127,26 @@ Public Class frmAboutSub
         Me.cmdUnlockLic.Text = ProductInfo.mMessages.GetButtonText(ProductInfo.mLanguage, "Unlock")
         Dim Subscriptions As New Subscriptions
         If Subscriptions.IsSubscriptionActive(ProductInfo.mProductCode, ProductInfo.LicenseInfo.LicenseKeyV2) Then
-            Dim U1 As String
-            Dim U2 As String
-            Dim Code1 As String
-            Dim Code2 As String
+            Dim SubscriptionInfo As String
+            Dim StoredAPIKey As String
+            Dim StoredWooUserName As String
+            Dim StoredSubscriptionType As String
 
-            U1 = ReadIni(ProductInfo.LicenseInfo.LicenseKeyV2, ProductInfo.mProductCode, "Info", "U1Code")
-            If U1 Is Nothing Then U1 = ""
-            U2 = ReadIni(ProductInfo.LicenseInfo.LicenseKeyV2, ProductInfo.mProductCode, "Info", "U2Code")
-            If U2 Is Nothing Then U2 = ""
-            Code1 = ""
-            ' U1 is used only when it holds exactly two parts. For example, "AB|CD" gives Code1
-            ' "AB". Any other shape leaves Code1 empty and omits message 11007.
-            If U1.Split(New Char() {CChar("|")}).Count = 2 Then
-                Code1 = U1.Split(New Char() {CChar("|")})(0)
-                Code2 = U1.Split(New Char() {CChar("|")})(1)
+            SubscriptionInfo = ReadIni(ProductInfo.LicenseInfo.LicenseKeyV2, ProductInfo.mProductCode, "Info", "U1Code")
+            If SubscriptionInfo Is Nothing Then SubscriptionInfo = ""
+            StoredAPIKey = ReadIni(ProductInfo.LicenseInfo.LicenseKeyV2, ProductInfo.mProductCode, "Info", "U2Code")
+            If StoredAPIKey Is Nothing Then StoredAPIKey = ""
+            StoredWooUserName = ""
+            ' SubscriptionInfo is used only when it holds exactly two parts. For example, "AB|CD"
+            ' gives StoredWooUserName "AB". Any other shape leaves it empty and omits message 11007.
+            If SubscriptionInfo.Split(New Char() {CChar("|")}).Count = 2 Then
+                StoredWooUserName = SubscriptionInfo.Split(New Char() {CChar("|")})(0)
+                StoredSubscriptionType = SubscriptionInfo.Split(New Char() {CChar("|")})(1)
             End If
 
             Me.lblLicensedTo.Text = ProductInfo.mMessages.GetMessage(ProductInfo.mLanguage, 11006) & vbCrLf
-            If Code1 <> "" Then Me.lblLicensedTo.Text = Me.lblLicensedTo.Text & vbCrLf & Replace(ProductInfo.mMessages.GetMessage(ProductInfo.mLanguage, 11007), "%s", Code1)
-            If U2 <> "" Then Me.lblLicensedTo.Text = Me.lblLicensedTo.Text & vbCrLf & Replace(ProductInfo.mMessages.GetMessage(ProductInfo.mLanguage, 11008), "%s", U2)
+            If StoredWooUserName <> "" Then Me.lblLicensedTo.Text = Me.lblLicensedTo.Text & vbCrLf & Replace(ProductInfo.mMessages.GetMessage(ProductInfo.mLanguage, 11007), "%s", StoredWooUserName)
+            If StoredAPIKey <> "" Then Me.lblLicensedTo.Text = Me.lblLicensedTo.Text & vbCrLf & Replace(ProductInfo.mMessages.GetMessage(ProductInfo.mLanguage, 11008), "%s", StoredAPIKey)
         Else
             If ProductInfo.LicenseInfo.IsUnlocked Then
                 Me.lblLicensedTo.Text = ProductInfo.mMessages.GetMessage(ProductInfo.mLanguage, 10008) & vbCrLf &

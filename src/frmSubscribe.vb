@@ -77,7 +77,7 @@ Public Class frmSubscribe
     ''' </summary>
     Public Sub AboutLoad(ByRef ProductInfo As PPLICProductInfo)
         On Error Resume Next
-        Dim RegEx As String
+        Dim Msg As String
 
         Me.Text = Replace(ProductInfo.mMessages.GetMessage(ProductInfo.mLanguage, 10000), "%s", ParentObject.OEMProductLongName)
         lblProduct.Text = ParentObject.OEMProductLongName & vbCrLf & ProductInfo.mMessages.GetMessage(ProductInfo.mLanguage, 10001) & " " & ProductInfo.mProductVersion & " (" & ProductInfo.mProductCode & ")"
@@ -93,9 +93,9 @@ Public Class frmSubscribe
             ' An end date on or before 1/1/1991 means no end date, so only the licensed message is
             ' shown.
             If ProductInfo.LicenseInfo.LicenseEndDate > CDate("1/1/1991") Then
-                RegEx = ProductInfo.mMessages.GetMessage(ProductInfo.mLanguage, 10005)
-                RegEx = Replace(RegEx, "%d", ProductInfo.LicenseInfo.LicenseEndDate)
-                lblLicensedTo.Text = lblLicensedTo.Text & vbCrLf & RegEx
+                Msg = ProductInfo.mMessages.GetMessage(ProductInfo.mLanguage, 10005)
+                Msg = Replace(Msg, "%d", ProductInfo.LicenseInfo.LicenseEndDate)
+                lblLicensedTo.Text = lblLicensedTo.Text & vbCrLf & Msg
             End If
         Else
             If ProductInfo.LicenseInfo.IsUnlocked() Then
@@ -107,10 +107,10 @@ Public Class frmSubscribe
                 ' Now includes the time of day, so a trial ending at midnight counts as expired
                 ' for that whole day.
                 If Now <= ProductInfo.LicenseInfo.DemoEndDate Then
-                    RegEx = ProductInfo.mMessages.GetMessage(ProductInfo.mLanguage, 10006)
-                    RegEx = Replace(RegEx, "%n", ProductInfo.LicenseInfo.DemoPeriod())
-                    RegEx = Replace(RegEx, "%d", ProductInfo.LicenseInfo.DemoEndDate())
-                    lblLicensedTo.Text = RegEx
+                    Msg = ProductInfo.mMessages.GetMessage(ProductInfo.mLanguage, 10006)
+                    Msg = Replace(Msg, "%n", ProductInfo.LicenseInfo.DemoPeriod())
+                    Msg = Replace(Msg, "%d", ProductInfo.LicenseInfo.DemoEndDate())
+                    lblLicensedTo.Text = Msg
                 Else
                     lblLicensedTo.Text = ProductInfo.mMessages.GetMessage(ProductInfo.mLanguage, 10007)
                 End If
