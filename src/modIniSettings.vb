@@ -60,7 +60,7 @@ Module modIniSettings
         ServiceProviderLoaded = True
     End Sub
 
-    Friend Function IniSettingsReadIni(ByVal Section As String, ByVal Key As String, Optional ByVal Entrypted As Boolean = False) As String
+    Friend Function IniSettingsReadIni(ByVal Section As String, ByVal Key As String, Optional ByVal Encrypted As Boolean = False) As String
         If Not ServiceProviderLoaded Then SetServiceProvider()
 
         Dim INIFile As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\ValneRio" & "\settings.INI"
@@ -72,10 +72,9 @@ Module modIniSettings
             If Not size = 0 Then IniSettingsReadIni = Microsoft.VisualBasic.Left(temp, size)
 
             If (IniSettingsReadIni IsNot Nothing) Then
-                If Entrypted = True Then
+                If Encrypted = True Then
                     IniSettingsReadIni = IniSettingsDecryptData(IniSettingsReadIni)
                 End If
-                IniSettingsReadIni = IniSettingsReadIni
 
                 'Entry
             Else
@@ -87,13 +86,13 @@ Module modIniSettings
         End If
     End Function
 
-    Friend Sub IniSettingsWriteIni(ByVal Section As String, ByVal Key As String, ByVal Value As String, ByVal Entrypted As Boolean)
+    Friend Sub IniSettingsWriteIni(ByVal Section As String, ByVal Key As String, ByVal Value As String, ByVal Encrypted As Boolean)
         If Not ServiceProviderLoaded Then SetServiceProvider()
 
         Dim INIFile As String = (Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "\ValneRio" & "\settings.INI")
 
         If Value IsNot Nothing Then
-            If Entrypted = True Then
+            If Encrypted = True Then
                 Value = IniSettingsEncryptData(Value)
             End If
         End If
