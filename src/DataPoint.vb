@@ -39,11 +39,11 @@ Public Class DataPoint
 
         Public Function DataPointEnabled() As Boolean
             Dim intItem As Short
-            Dim shtTagItem As Short
+            Dim TagCount As Short
             Dim ReturnValue As Boolean
             Try
-                shtTagItem = _Presentation.Tags.Count
-                For intItem = 1 To shtTagItem
+                TagCount = _Presentation.Tags.Count
+                For intItem = 1 To TagCount
                     ' This is a prefix match, so any tag name starting with this text counts.
                     If Left$(_Presentation.Tags.Name(intItem), Len("TAKE-OFF VERSION")) = UCase("TAKE-OFF VERSION") Then
                         ReturnValue = True

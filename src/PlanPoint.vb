@@ -263,7 +263,7 @@ Public Class PlanPoint
             If Visible = True Then
                 If Initial = True Then 'additional criterium
                     If (CheckTime = True And _
-                        Now.ToString("T") = CDate(TimeLimit1).ToString("T")) Or _
+                        Now.ToString("T") = TimeLimit1.ToString("T")) Or _
                        (CheckTime = False And _
                         Now.ToString("T") = CDate("#12:00:00 AM#").ToString("T")) Then
                         'skip condition, initial visibility will be solved during launch
