@@ -621,14 +621,10 @@ Public Class Licensing
     Private WithEvents fAboutSubscriptions As frmAboutSub
 
     Public Sub ShowAbout(ParentLeft As Single, ParentTop As Single, ParentWidth As Single, ParentHeight As Single, Language As String, DisplayNoLicenseInfo As Boolean)
-        Dim iWidth, iHeight As Double
-
         If mEnabled = False Then Exit Sub
 
         LoadLicenseInfo()
         fAbout = New frmAbout(Parent)
-        iWidth = 20
-        iHeight = 20
 
         Select Case mProductInfo.mProductCode
             Case "DP11STD", "DP11ENT", "DP11VWR", "DP11RT"
@@ -713,14 +709,10 @@ Public Class Licensing
     End Sub
 
     Public Sub ShowAboutSubscriptions(ParentLeft As Single, ParentTop As Single, ParentWidth As Single, ParentHeight As Single, Language As String, DisplayNoLicenseInfo As Boolean)
-        Dim iWidth, iHeight As Double
-
         If mEnabled = False Then Exit Sub
 
         LoadLicenseInfo()
         fAboutSubscriptions = New frmAboutSub(Parent)
-        iWidth = 20
-        iHeight = 20
 
         Select Case mProductInfo.mProductCode
             Case "DP30STD", "DP30ENT", "DP30VWR", "DP30RT", "DP30IND", "DP30IP"

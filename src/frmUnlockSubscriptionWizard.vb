@@ -66,12 +66,10 @@ Public Class frmUnlockSubscriptionWizard
 
         ElseIf frmUserIDAndPassword.Visible Then
 
-            Dim B As Boolean
             ' Next stays disabled during the call so a second click cannot start another
             ' deactivation. It is re-enabled either way, so a failed attempt can be retried.
             cmdNext.Enabled = False
-            B = ProductDeactivated()
-            If B Then
+            If ProductDeactivated() Then
                 frmUserIDAndPassword.Visible = False
                 lblDeactivationResults.Text = ProductInfo.mMessages.GetMessage(ProductInfo.mLanguage, 12012)
                 cmdNext.Text = ProductInfo.mMessages.GetButtonText(ProductInfo.mLanguage, "OK")
@@ -253,7 +251,6 @@ Public Class frmUnlockSubscriptionWizard
         If sAPIKey Is Nothing Then sAPIKey = ""
         If sCredentials.Split("|"c).Count() = 2 Then
             sUserName = sCredentials.Split("|"c)(0)
-            Dim sPWD As String = sCredentials.Split("|"c)(1)
         End If
         ' This runs after Load, so these INI values replace the ProductInfo credentials. Each
         ' assignment fires TextChanged, which re-evaluates the Next button.
